@@ -474,7 +474,7 @@ Public Class clsRegistMainProc
             'iteranInstallHelperパス
             ProgramPath = "etc\iteranInstallHelper.exe"
             ' The path is wrapped in quotes so that a RootPath containing spaces stays one file
-            ' name. exeCmd strips these quotes before its File.Exists check.
+            ' name. exeCmd strips these quotes before its File.Exists check and Process.Start.
             InstallPath = """" & Path.Combine(cInfo.RootPath, ProgramPath) & """"
             frameworkBoolCurrent = 0
 
@@ -813,7 +813,7 @@ Public Class clsRegistMainProc
             'プロセス実行
             Dim psi As New ProcessStartInfo()
             psi.CreateNoWindow = True
-            psi.FileName = strCommand
+            psi.FileName = strCommand.Replace("""", "")
             psi.Arguments = strArgs
             psi.WindowStyle = ProcessWindowStyle.Hidden
             myProcess = Process.Start(psi)
