@@ -441,6 +441,7 @@ Public Class frmStart
 
                 CloseFlg = True
                 Me.Close()
+                Exit Sub
             End If
 
             'LBLの設定情報取得、設定
