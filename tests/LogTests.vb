@@ -1,9 +1,5 @@
 Public Class LogTests
 
-    Private Shared Function ReadLog(ByVal file As String) As String
-        Return IO.File.ReadAllText(file, Text.Encoding.GetEncoding("shift_jis"))
-    End Function
-
     <Fact>
     Public Sub LogFileIsNamedByDateInTheBackupFolder()
         Dim info As New clsCommonInfo()

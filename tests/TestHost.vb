@@ -9,7 +9,7 @@ Friend Module TestHost
 
     Friend ReadOnly AppDir As String = Path.GetDirectoryName(GetType(frmStart).Assembly.Location)
     Friend ReadOnly BackupDir As String = Path.Combine(Mid(Path.GetTempPath, 1, 3), "iTERAN_Backup")
-    Friend Const HostKey As String = "SOFTWARE\EVRIFEN\ITERAN"
+    Private Const HostKey As String = "SOFTWARE\EVRIFEN\ITERAN"
     Private Const UninstallKey As String = "Software\Microsoft\Windows\CurrentVersion\Uninstall\iTERAN_AE"
 
     ''' <summary>Installs a stand-in host of the given version in a new folder; Nothing removes it.</summary>
@@ -73,9 +73,12 @@ Friend Module TestHost
         timer.Start()
     End Sub
 
+    Friend Function ReadLog(ByVal file As String) As String
+        Return IO.File.ReadAllText(file, Text.Encoding.GetEncoding("shift_jis"))
+    End Function
+
     Friend Function TodayLog() As String
-        Return File.ReadAllText(Path.Combine(BackupDir, "upLog_" & Now.ToString("yyyyMMdd") & ".log"),
-                                Text.Encoding.GetEncoding("shift_jis"))
+        Return ReadLog(Path.Combine(BackupDir, "upLog_" & Now.ToString("yyyyMMdd") & ".log"))
     End Function
 
 End Module
