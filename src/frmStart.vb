@@ -274,10 +274,7 @@ Public Class frmStart
 
                     cInfo.WriteLog("インストールされているiTERANバージョン[" & InstallVersion & "]", False)
 
-                    ' Dots are removed and the two strings are compared as text, character by
-                    ' character. For example, "2.1.0" becomes "210" and "2.0.5" becomes "205";
-                    ' "210" > "205", so the installed version is too old.
-                    If NeedVersion.Replace(".", "") > InstallVersion.Replace(".", "") Then
+                    If IsOlderVersion(InstallVersion, NeedVersion) Then
                         Return False
                     Else
                         Return True
@@ -314,8 +311,8 @@ Public Class frmStart
             'XMLファイル読込み
             Dim Ds As New DataSet
             ' Any failure gives "0", including a missing file, a missing iTeranConf table or a
-            ' missing Value column. A "0" compares lower than any required version whose first
-            ' digit is above 0, so an unreadable file is treated as too old.
+            ' missing Value column. A "0" is older than any required version above 0, so an
+            ' unreadable file is treated as too old.
             Ds.ReadXml(strFilePath)
 
             'データ取得
@@ -338,6 +335,24 @@ Public Class frmStart
             Return "0"
 
         End Try
+
+    End Function
+
+    ''' <summary>
+    ''' インストールバージョンが必要バージョンより古いか判定（ドット区切りの各部を数値で比較）
+    ''' </summary>
+    Private Function IsOlderVersion(ByVal InstallVersion As String, ByVal NeedVersion As String) As Boolean
+
+        Dim installPart() As String = InstallVersion.Split("."c)
+        Dim needPart() As String = NeedVersion.Split("."c)
+
+        For i As Integer = 0 To Math.Max(installPart.Length, needPart.Length) - 1
+            Dim install As Double = If(i < installPart.Length, Val(installPart(i)), 0)
+            Dim need As Double = If(i < needPart.Length, Val(needPart(i)), 0)
+            If install <> need Then Return install < need
+        Next
+
+        Return False
 
     End Function
 
@@ -701,7 +716,7 @@ Public Class frmStart
 
                 cInfo.WriteLog("必要バージョン：" & verRegist, False)
                 cInfo.WriteLog("インストールバージョン：" & verInstall, False)
-                If verRegist.Replace(".", "") > verInstall.Replace(".", "") Then
+                If IsOlderVersion(verInstall, verRegist) Then
 
                     '上書インストーラフォルダ存在確認True：False
                     If Me.iTERANInstallerExist() Then

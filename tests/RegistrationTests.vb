@@ -31,6 +31,9 @@ Public Class RegistrationTests
             Assert.Equal(0, form.iTERANSituation())
             Assert.Equal(Path.Combine(dir, "conf", ChainCode), InfoOf(form).FileCopyToConf)
             Assert.Equal(Path.Combine(dir, "mdb"), InfoOf(form).FileCopyToMdb)
+            ' A part with more digits than the required one is still newer.
+            WriteVersion(dir, "10.0.0")
+            Assert.Equal(0, form.iTERANSituation())
         Finally
             CloseStart(form)
         End Try
