@@ -914,10 +914,11 @@ Public Class clsRegistMainProc
             cInfo.WriteLog(".NET Framework インストールReleaseバージョン：" & NetFrame4Regist, False)
             cInfo.WriteLog(".NET Framework 必要Releaseバージョン：" & NetFrame4_6Release, False)
 
-            ' Only a Release value greater than 393295 counts as installed. A missing or
-            ' non-numeric value becomes 0 and also returns False.
-            If NetFrame4Regist <= NetFrame4_6Release Then
+            ' A Release value of 393295 or more counts as installed. A missing or non-numeric
+            ' value becomes 0 and returns False.
+            If NetFrame4Regist < NetFrame4_6Release Then
                 cInfo.WriteLog(".NET Framework 4.6インストール必要", False)
+                regkey.Close()
                 Return False
             End If
 

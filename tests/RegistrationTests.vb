@@ -46,6 +46,9 @@ Public Class RegistrationTests
         Dim form As frmStart = OpenStart()
         Try
             Assert.Equal(0, form.iTERANSituation())
+            ' Release 393295 is .NET Framework 4.6 itself.
+            SetValue("SOFTWARE\Microsoft\NET Framework Setup\NDP\v4\Full", "Release", 393295)
+            Assert.True(New clsRegistMainProc(InfoOf(form)).checkFrameWork4Reg())
             Assert.True(New clsRegistMainProc(InfoOf(form)).ProcPatternRegist())
 
             For Each copied As String In {"conf/0000012345/ChainSetting.xml", "rpt/0000012345/Order.rpt",
