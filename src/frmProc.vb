@@ -155,6 +155,7 @@ Public Class ProgressDialog
             ' This blocks until the form is first activated, so procForm is ready for Invoke once
             ' Show returns.
             startEvent.WaitOne()
+            startEvent.Close()
 
         Catch ex As Exception
 
@@ -210,7 +211,12 @@ Public Class ProgressDialog
 
     Public Sub Dispose() Implements IDisposable.Dispose
 
-        procForm.Invoke(New MethodInvoker(AddressOf procForm.Dispose))
+        ' After Close, Run disposes the form itself once ShowDialog returns.
+        If closing Then
+            procThread.Join()
+        Else
+            procForm.Invoke(New MethodInvoker(AddressOf procForm.Dispose))
+        End If
 
     End Sub
 

@@ -28,6 +28,7 @@ Public Class ScreenTests
             dialog.Close()
         End Try
         Assert.True(SpinWait.SpinUntil(Function() form.IsDisposed, 5000))
+        dialog.Dispose()
     End Sub
 
     <Fact>
