@@ -257,7 +257,9 @@ Public Class clsCommonInfo
             Const REG_KEY_NAME As String = "SOFTWARE\EVRIFEN\ITERAN"
 
             ' キーを指定してインストーラで設定されたレジストリ情報を読み込む
-            Dim strInstallDir As String = CStr(Win32.Registry.LocalMachine.OpenSubKey(REG_KEY_NAME, False).GetValue("INSTALL_DIR"))
+            Dim regkey As Win32.RegistryKey = Win32.Registry.LocalMachine.OpenSubKey(REG_KEY_NAME, False)
+            Dim strInstallDir As String = CStr(regkey.GetValue("INSTALL_DIR"))
+            regkey.Close()
 
             If strInstallDir Is Nothing Then
                 strInstallDir = String.Empty

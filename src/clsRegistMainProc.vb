@@ -342,6 +342,9 @@ Public Class clsRegistMainProc
             Throw New Exception("データベースへ情報登録処理エラー: setMDBChainCode" & vbCrLf _
                                 & ex.Message.ToString & vbCrLf _
                                 & ex.StackTrace.ToString)
+        Finally
+            'エラー時もデータベース切断
+            If Not IsNothing(db) Then db.DBClose()
         End Try
 
 
@@ -801,7 +804,7 @@ Public Class clsRegistMainProc
     Private Function exeCmd(ByVal strCommand As String, _
                             ByVal strArgs As String) As Integer
 
-        Dim myProcess As Process
+        Dim myProcess As Process = Nothing
 
         Try
             '実行ファイルが存在しない場合はエラーを返す
@@ -817,7 +820,11 @@ Public Class clsRegistMainProc
             psi.Arguments = strArgs
             psi.WindowStyle = ProcessWindowStyle.Hidden
             myProcess = Process.Start(psi)
-            myProcess.PriorityClass = ProcessPriorityClass.Normal
+            Try
+                myProcess.PriorityClass = ProcessPriorityClass.Normal
+            Catch ex As InvalidOperationException
+                ' 既に終了したプロセスには優先度を設定できない
+            End Try
 
             '終了まで待機する
             myProcess.WaitForExit()
@@ -835,6 +842,9 @@ Public Class clsRegistMainProc
             Throw New Exception("コマンド実行処理エラー: exeCmd" & vbCrLf & _
                                 ex.Message.ToString & vbCrLf & _
                                 ex.StackTrace.ToString)
+        Finally
+            'エラー時もプロセス解放
+            If Not IsNothing(myProcess) Then myProcess.Close()
         End Try
 
     End Function

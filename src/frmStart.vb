@@ -652,6 +652,7 @@ Public Class frmStart
 
                 Dim DisplayName As String _
                 = CStr(rk.GetValue("DisplayName"))
+                rk.Close()
 
                 ' CStr of a missing value gives Nothing, so entries without a DisplayName are
                 ' skipped.
@@ -664,6 +665,8 @@ Public Class frmStart
 
                 End If
             Next
+
+            rkComputer.Close()
 
             Return keyCount
 
