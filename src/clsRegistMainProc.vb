@@ -839,12 +839,11 @@ Public Class clsRegistMainProc
             Return returncode
 
         Catch ex As Exception
+            'エラー時もプロセス解放
+            If Not IsNothing(myProcess) Then myProcess.Close()
             Throw New Exception("コマンド実行処理エラー: exeCmd" & vbCrLf & _
                                 ex.Message.ToString & vbCrLf & _
                                 ex.StackTrace.ToString)
-        Finally
-            'エラー時もプロセス解放
-            If Not IsNothing(myProcess) Then myProcess.Close()
         End Try
 
     End Function
@@ -919,6 +918,7 @@ Public Class clsRegistMainProc
                 Return False
             Else
                 NetFrame4Regist = GetDecimalItem(regkey.GetValue("Release"))
+                regkey.Close()
             End If
 
             cInfo.WriteLog(".NET Framework インストールReleaseバージョン：" & NetFrame4Regist, False)
@@ -928,11 +928,8 @@ Public Class clsRegistMainProc
             ' value becomes 0 and returns False.
             If NetFrame4Regist < NetFrame4_6Release Then
                 cInfo.WriteLog(".NET Framework 4.6インストール必要", False)
-                regkey.Close()
                 Return False
             End If
-
-            regkey.Close()
 
             cInfo.WriteLog(".NET Framework 4.6インストール不要", False)
             Return True
