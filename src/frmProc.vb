@@ -14,11 +14,9 @@ Public Class frmProc
 
         Try
 
-            Dim strOld As String
             ' All dots are stripped before new ones are added, so they never pile up. Any "・" in
             ' the configured text is stripped too.
-            strOld = Replace(Me.lblMsg3.Text, "・", "")
-            Me.lblMsg3.Text = strOld
+            Me.lblMsg3.Text = Replace(Me.lblMsg3.Text, "・", "")
 
             TimerCount += 1
 
@@ -58,7 +56,7 @@ Public Class ProgressDialog
 
     Private procForm As frmProc
     Private startEvent As ManualResetEvent
-    Private closing As [Boolean] = False
+    Private closing As Boolean = False
     Private ownerForm As Form
     Private procThread As Thread
     Private _minimum As Integer = 0
@@ -104,7 +102,7 @@ Public Class ProgressDialog
         Set(ByVal Value As Integer)
             _maximum = Value
             If procForm IsNot Nothing Then
-                procForm.Invoke(New MethodInvoker(AddressOf SetProgressMaximun))
+                procForm.Invoke(New MethodInvoker(AddressOf SetProgressMaximum))
             End If
         End Set
 
@@ -239,7 +237,7 @@ Public Class ProgressDialog
 
     End Sub
 
-    Private Sub SetProgressMaximun()
+    Private Sub SetProgressMaximum()
 
         If procForm IsNot Nothing And Not procForm.IsDisposed Then
             procForm.ProgressBar1.Maximum = _maximum
