@@ -467,7 +467,7 @@ Public Class clsRegistMainProc
 
         Dim ProgramPath As String
         Dim InstallPath As String
-        Dim frameworkBoolCurrent As Integer = 0
+        Dim helperReturnCode As Integer = 0
         Dim NET35InstallPath As String = "etc\dotnetfx35.exe"
         Dim NET35LangPackInstallPath As String = "etc\dotnetfx35langpack_x86ja.exe"
         Dim existNet35Installer As Boolean
@@ -479,7 +479,7 @@ Public Class clsRegistMainProc
             ' The path is wrapped in quotes so that a RootPath containing spaces stays one file
             ' name. exeCmd strips these quotes before its File.Exists check and Process.Start.
             InstallPath = """" & Path.Combine(cInfo.RootPath, ProgramPath) & """"
-            frameworkBoolCurrent = 0
+            helperReturnCode = 0
 
             'ログ出力
             cInfo.WriteLog("ツールインストール処理開始", False)
@@ -532,14 +532,14 @@ Public Class clsRegistMainProc
 
             ' An exit code of 0 means 3.5 is present. Any other code, including 9000, leads into
             ' the install branch.
-            frameworkBoolCurrent = exeCmd(InstallPath, "-C 2")
+            helperReturnCode = exeCmd(InstallPath, "-C 2")
 
             'ログ出力
-            cInfo.WriteLog(".NET Framework 3.5 インストール確認終了：iteranInstallHelper.exeリターンコード[" & frameworkBoolCurrent & "]", False)
+            cInfo.WriteLog(".NET Framework 3.5 インストール確認終了：iteranInstallHelper.exeリターンコード[" & helperReturnCode & "]", False)
 
             frmPrg.Value += 5
 
-            If frameworkBoolCurrent = 0 Then
+            If helperReturnCode = 0 Then
                 '.NET Framework 3.5インストール済み時
                 cInfo.WriteLog(".NET Framework 3.5 インストール済", False)
             Else
@@ -557,23 +557,23 @@ Public Class clsRegistMainProc
                         frmPrg.Message = ".NET Framework 3.5 インストール中"
 
                         '.NET Framework 3.5インストール
-                        frameworkBoolCurrent = exeCmd(InstallPath, "-S 102")
+                        helperReturnCode = exeCmd(InstallPath, "-S 102")
 
                         'ログ出力
-                        cInfo.WriteLog(".NET Framework 3.5 インストール処理終了：iteranInstallHelper.exeリターンコード[" & frameworkBoolCurrent & "]", False)
+                        cInfo.WriteLog(".NET Framework 3.5 インストール処理終了：iteranInstallHelper.exeリターンコード[" & helperReturnCode & "]", False)
 
                         'ログ出力
-                        If frameworkBoolCurrent = 0 Then
+                        If helperReturnCode = 0 Then
                             'インストール済み
                             cInfo.WriteLog(".NET Framework 3.5 インストール処理終了", False)
-                        ElseIf frameworkBoolCurrent = 3010 Then
+                        ElseIf helperReturnCode = 3010 Then
                             'OK（要再起動） ※再起動前なので
                             cInfo.WriteLog(".NET Framework 3.5 インストール処理終了(再起動要求無視)", False)
                         Else
                             ' Exit codes other than 0 and 3010 stop the run. Code 3010, reboot
                             ' required, is accepted and the reboot is not done here.
-                            MsgBox(".NET Framework 3.5インストール中にエラーが発生しました。[" & frameworkBoolCurrent & "]", MsgBoxStyle.Exclamation, frmPrg.Message)
-                            cInfo.WriteLog("エラー：.NET Framework 3.5インストール：iteranInstallHelper.exeリターンコード[" & frameworkBoolCurrent & "]", True)
+                            MsgBox(".NET Framework 3.5インストール中にエラーが発生しました。[" & helperReturnCode & "]", MsgBoxStyle.Exclamation, frmPrg.Message)
+                            cInfo.WriteLog("エラー：.NET Framework 3.5インストール：iteranInstallHelper.exeリターンコード[" & helperReturnCode & "]", True)
                             returncode = 1
                             frmPrg.Value += 10
                             Return False
@@ -734,7 +734,7 @@ Public Class clsRegistMainProc
 
         Dim ProgramPath As String
         Dim InstallPath As String
-        Dim frameworkBoolCurrent As Integer
+        Dim helperReturnCode As Integer
         Dim InstallDir As String
 
         Try
@@ -753,16 +753,16 @@ Public Class clsRegistMainProc
             cInfo.WriteLog("iTERANアップグレード処理開始[iteranInstallHelperVB.exe]", False)
 
             'iteranInstallHelper(VB)実行
-            frameworkBoolCurrent = exeCmd(InstallPath, "1")
+            helperReturnCode = exeCmd(InstallPath, "1")
 
             'ログ出力
-            cInfo.WriteLog("iTERANアップグレード処理終了：iteranInstallHelperVB.exeリターンコード[" & frameworkBoolCurrent & "]", False)
+            cInfo.WriteLog("iTERANアップグレード処理終了：iteranInstallHelperVB.exeリターンコード[" & helperReturnCode & "]", False)
 
             ' Any nonzero result stops the run before files, database or registry are touched.
-            If frameworkBoolCurrent <> 0 Then
+            If helperReturnCode <> 0 Then
                 '更新処理に失敗
-                MsgBox("iTERANアップグレード処理中にエラーが発生しました。[" & frameworkBoolCurrent & "]", MsgBoxStyle.Exclamation, frmPrg.Message)
-                cInfo.WriteLog("エラー：iTERANアップグレード処理：iteranInstallHelperVB.exeリターンコード[" & frameworkBoolCurrent & "]", True)
+                MsgBox("iTERANアップグレード処理中にエラーが発生しました。[" & helperReturnCode & "]", MsgBoxStyle.Exclamation, frmPrg.Message)
+                cInfo.WriteLog("エラー：iTERANアップグレード処理：iteranInstallHelperVB.exeリターンコード[" & helperReturnCode & "]", True)
                 Return False
             End If
 
