@@ -735,14 +735,11 @@ Public Class clsRegistMainProc
         Dim ProgramPath As String
         Dim InstallPath As String
         Dim helperReturnCode As Integer
-        Dim InstallDir As String
 
         Try
             'iteranInstallHelper(VB)パス
             ProgramPath = "etc\iteranInstallHelperVB.exe"
             InstallPath = """" & Path.Combine(cInfo.RootPath, ProgramPath) & """"
-
-            InstallDir = String.Empty
 
             'ログ出力
             cInfo.WriteLog("iTERANアップグレード処理開始", False)
@@ -769,12 +766,10 @@ Public Class clsRegistMainProc
             frmPrg.Value += 20
 
             'インストールDir取得
-            InstallDir = cInfo.GetInstallDirFromReg()
-
             ' After the upgrade the install folder is read again from the registry and the copy
             ' paths are rebuilt, so FileCopy and setMDBChainCode, which run later, use the
             ' upgraded location.
-            cInfo.InstallDirectory = InstallDir
+            cInfo.InstallDirectory = cInfo.GetInstallDirFromReg()
 
             ' This must follow the InstallDirectory assignment, because the copy paths are built
             ' from it.
@@ -901,7 +896,6 @@ Public Class clsRegistMainProc
         Try
 
             '.NET Framework 4レジストリチェック
-            Dim NetFrame45Regist As String = String.Empty
             Dim Keymei As String
 
             'v4以上はRelease値で検査
