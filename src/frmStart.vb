@@ -796,7 +796,7 @@ Public Class frmStart
         Try
             ' The first three characters of the temp path are its drive root. For example,
             ' "C:\...\Temp\" gives "C:\iTERAN_Backup".
-            tempPath = IO.Path.Combine(Mid(IO.Path.GetTempPath, 1, 3), "iTERAN_Backup")
+            tempPath = IO.Path.Combine(Mid(IO.Path.GetTempPath, 1, 3), clsCommonInfo.UGBK_DIR)
 
             'ファイル名
             checkFile = ""
