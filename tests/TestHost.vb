@@ -8,7 +8,7 @@ Imports System.Windows.Forms
 Friend Module TestHost
 
     Friend ReadOnly AppDir As String = Path.GetDirectoryName(GetType(frmStart).Assembly.Location)
-    Friend ReadOnly BackupDir As String = Path.Combine(Mid(Path.GetTempPath, 1, 3), "iTERAN_Backup")
+    Friend ReadOnly BackupDir As String = Path.Combine(Mid(Path.GetTempPath, 1, 3), clsCommonInfo.UGBK_DIR)
     Private Const HostKey As String = "SOFTWARE\EVRIFEN\ITERAN"
     Private Const UninstallKey As String = "Software\Microsoft\Windows\CurrentVersion\Uninstall\iTERAN_AE"
 
